@@ -15,6 +15,7 @@ Module ModuleMain
     Public DestinationDir As String
     Public arBaseName() As String
     Public arLoginName() As String
+    Public AppDir As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("\"c, "/"c)
     ''' <summary>
     ''' Shows the server's error number, message and procedure name in one box; the icon defaults to
     ''' an exclamation mark.
@@ -35,6 +36,22 @@ Module ModuleMain
         ' Drops only one trailing backslash, so "C:\Data\" becomes "C:\Data".
         strResult = IIf(Right(strResult, 1) = "\", Left(strResult, strResult.Length - 1), strResult)
         Return strResult
+    End Function
+    ''' <summary>
+    ''' Reads strName=value from AdminMSDE.ini in AppDir; the key match ignores case. Returns strDefault
+    ''' when the file or the key is missing.
+    ''' </summary>
+    Public Function GetParamINI(ByVal strName As String, ByVal strDefault As String) As String
+        Dim strFile As String = IO.Path.Combine(AppDir, "AdminMSDE.ini")
+        If Not IO.File.Exists(strFile) Then Return strDefault
+        Dim strLine As String
+        For Each strLine In IO.File.ReadAllLines(strFile)
+            Dim i As Integer = InStr(strLine, "=")
+            If i > 0 AndAlso StrComp(Trim(Left(strLine, i - 1)), strName, vbTextCompare) = 0 Then
+                Return Trim(Mid(strLine, i + 1))
+            End If
+        Next
+        Return strDefault
     End Function
     Public Function GetServerName() As String
         Dim strResult As String
