@@ -19,7 +19,7 @@ Public Class Reply
         W.Write(CUShort(columns.Length))
         For i As Integer = 0 To columns.Length - 1
             W.Write(0UI) ' user type
-            W.Write(CUShort(1)) ' nullable
+            W.Write(CUShort(If(types(i) Is GetType(String), 1, 0))) ' only strings are nullable
             If types(i) Is GetType(String) Then
                 W.Write(CByte(&HE7))
                 W.Write(CUShort(8000))
