@@ -52,9 +52,9 @@ Public Class BaseTests
         f.cmbBaseNameDetach.SelectedIndex = -1
         Assert.Equal("Base Name is not found!", Click(f.btnDetach))
         f.cmbBaseNameDetach.Text = "detachme"
-        Using con As SqlConnection = Connect("detachme")
-            Assert.Contains("Error N 3703", Click(f.btnDetach))
-        End Using
+        Dim con As SqlConnection = Connect("detachme")
+        Assert.Contains("Error N 3703", Click(f.btnDetach))
+        Release(con)
         Assert.Equal("Ok!", Click(f.btnDetach))
         ShowTab(f, f.TabPageBackup)
         ShowTab(f, f.TabPageDetach)
@@ -66,15 +66,15 @@ Public Class BaseTests
         Dim f As frmMain = Attached("checkme")
         ShowTab(f, f.TabPageDetach)
         f.cmbBaseNameDetach.Text = "checkme"
-        Using con As SqlConnection = Connect("checkme")
-            Assert.StartsWith("Connections to checkme" & vbCrLf & "User: " & Environment.MachineName & "/", Click(f.btnCheckConnect))
-        End Using
+        Dim con As SqlConnection = Connect("checkme")
+        Assert.StartsWith("Connections to checkme" & vbCrLf & "User: " & Environment.MachineName & "/", Click(f.btnCheckConnect))
+        Release(con)
         Assert.Equal("Ok!", Click(f.btnCheckConnect))
         ShowTab(f, f.TabPageRestore)
         f.cmbBaseNameRestore.Text = "checkme"
-        Using con As SqlConnection = Connect("checkme")
-            Assert.StartsWith("Connections to checkme", Click(f.btnCheckConnectForRestore))
-        End Using
+        con = Connect("checkme")
+        Assert.StartsWith("Connections to checkme", Click(f.btnCheckConnectForRestore))
+        Release(con)
         Assert.Equal("Ok!", Click(f.btnCheckConnectForRestore))
     End Sub
 
@@ -130,9 +130,9 @@ Public Class BaseTests
         Assert.Contains("Error N 3154", Click(f.btnRestore))
         f.cmbBaseNameRestore.Text = "keep"
         f.chReplace.Checked = True
-        Using con As SqlConnection = Connect("keep")
-            Assert.Contains("Error N 3101", Click(f.btnRestore))
-        End Using
+        Dim busy As SqlConnection = Connect("keep")
+        Assert.Contains("Error N 3101", Click(f.btnRestore))
+        Release(busy)
         Assert.Equal("Restore complete!", Click(f.btnRestore))
         Using con As SqlConnection = Connect("keep")
             Assert.Equal(1, Exec(con, "DELETE FROM r"))

@@ -83,6 +83,12 @@ Public Module Ui
         Return con
     End Function
 
+    ' Closes a second client and gives the server a moment to see its connection end.
+    Public Sub Release(ByVal con As SqlConnection)
+        con.Close()
+        Threading.Thread.Sleep(500)
+    End Sub
+
     Public Function Exec(ByVal con As SqlConnection, ByVal sql As String) As Integer
         Using cmd As New SqlCommand(sql, con)
             Return cmd.ExecuteNonQuery()
