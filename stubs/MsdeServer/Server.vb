@@ -68,7 +68,7 @@ Public Class Server
 
     Public Sub Execute(ByVal s As Session, ByVal sql As String, ByVal p As Dictionary(Of String, String), ByVal r As Reply)
         Dim text As String = Regex.Replace(sql, "\s+", " ").Trim()
-        Dim m As Match
+        Dim m As Match = Nothing
         Dim value = Function(i As Integer) Resolve(m.Groups(i).Value, p)
         SyncLock Me
             If Matches(text, "^select name from master\.dbo\.sysdatabases where has_dbaccess\(name\) = 1$", m) Then
