@@ -13,8 +13,10 @@ Public Class StartTests
     Public Sub Start_WrongPassword_LoginDialogShowsValuesAndConnects()
         Dim seen As New List(Of String)
         Dim tries As Integer = 0
+        Dim dialog As frmLogin = Nothing
         Dim f As frmMain = Open("wrong", Sub(d)
                                              Dim l As frmLogin = CType(d, frmLogin)
+                                             dialog = l
                                              seen.Add(l.txtServerName.Text & "|" & l.txtLogin.Text & "|" & l.txtPassword.Text)
                                              tries += 1
                                              l.txtPassword.Text = If(tries = 1, "still wrong", ServerFixture.SaPassword)
@@ -24,5 +26,7 @@ Public Class StartTests
         Assert.Equal(2, tries)
         Assert.Equal(ConnectionState.Open, conMaster.State)
         Assert.Equal(ServerFixture.ServerName, f.lblServerName.Text)
+        ' Here, not in the finalizer, where Mono fails to detach it from its owner.
+        dialog.Dispose()
     End Sub
 End Class
