@@ -220,29 +220,39 @@ Public Class Server
         Databases(db.Name) = db
     End Sub
 
-    ' Anything else is the SQL tab's batch: a leading USE switches the database, and the rest runs in
-    ' SQLite on that database's data file.
+    ' Anything else is the SQL tab's batch. A USE at its start, at the start of a line or after a ";"
+    ' (comments may stand before it) switches the database for what follows, and each part runs in
+    ' SQLite on its database's data file.
     Private Sub Batch(ByVal s As Session, ByVal sql As String, ByVal r As Reply)
-        Dim m As Match = Regex.Match(sql, "^\s*USE\s+" & V & "\s*;?", RegexOptions.IgnoreCase)
-        If m.Success Then
+        Dim changed As Long = 0
+        Dim start As Integer = 0
+        For Each m As Match In Regex.Matches(sql, "(?:^|;)(?:\s|--[^\n]*|/\*[\s\S]*?\*/)*USE\s+" & V, RegexOptions.IgnoreCase Or RegexOptions.Multiline)
+            changed += Run(s.Database, sql.Substring(start, m.Index - start))
+            Dim before As String = s.Database
             s.Database = Find(Resolve(m.Groups(1).Value, Nothing)).Name
-            sql = sql.Substring(m.Length)
-        End If
-        If sql.Trim() = "" Then Return
+            r.EnvChange(1, s.Database, before)
+            start = m.Index + m.Length
+        Next
+        changed += Run(s.Database, sql.Substring(start))
+        If changed > 0 Then r.Changed(changed)
+    End Sub
+
+    ' Runs a part of a batch on a database's data file; returns the rows it changed.
+    Private Function Run(ByVal database As String, ByVal sql As String) As Long
+        If sql.Trim() = "" Then Return 0
         Try
-            Using con As New SqliteConnection("Data Source=" & Databases(s.Database).Physical(0) & ";Pooling=False")
+            Using con As New SqliteConnection("Data Source=" & Databases(database).Physical(0) & ";Pooling=False")
                 con.Open()
                 Dim cmd As SqliteCommand = con.CreateCommand()
                 cmd.CommandText = sql
                 cmd.ExecuteNonQuery()
                 cmd.CommandText = "SELECT total_changes()"
-                Dim changed As Long = CLng(cmd.ExecuteScalar())
-                If changed > 0 Then r.Changed(changed)
+                Return CLng(cmd.ExecuteScalar())
             End Using
         Catch ex As SqliteException
             Throw New ServerError(ex.SqliteErrorCode, ex.Message)
         End Try
-    End Sub
+    End Function
 
     Private Function InDatabase(ByVal name As String) As IEnumerable(Of Session)
         Return Sessions.Where(Function(x) String.Equals(x.Database, name, StringComparison.OrdinalIgnoreCase)).ToList()

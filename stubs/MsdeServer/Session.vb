@@ -68,9 +68,7 @@ Public Class Session
 
     Private Sub Execute(ByVal sql As String, ByVal params As Dictionary(Of String, String), ByVal r As Reply)
         Try
-            Dim before As String = Database
             Server.Execute(Me, sql, params, r)
-            If Not String.Equals(before, Database) Then r.EnvChange(1, Database, before)
             If r.Pending Then r.Done(r.DoneToken, If(r.InProc, &H1, 0), -1)
         Catch ex As ServerError
             r.Fail(ex)

@@ -11,7 +11,7 @@ Public Class BaseTests
         Return files
     End Function
 
-    Private Shared Function Attached(ByVal name As String) As frmMain
+    Friend Shared Function Attached(ByVal name As String) As frmMain
         Dim files As String() = NewFiles(name)
         Using con As SqlConnection = Connect("master")
             Exec(con, "EXEC sp_attach_db @dbname = '" & name & "', @filename1 = '" & files(0) & "', @filename2 = '" & files(1) & "'")
