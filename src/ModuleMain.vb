@@ -34,7 +34,7 @@ Module ModuleMain
             strResult = Replace(strResult, "%AppDir%", AppDir, , , vbTextCompare)
         End If
         ' Drops only one trailing backslash, so "C:\Data\" becomes "C:\Data".
-        strResult = IIf(Right(strResult, 1) = "\", Left(strResult, strResult.Length - 1), strResult)
+        strResult = If(Right(strResult, 1) = "\", Left(strResult, strResult.Length - 1), strResult)
         Return strResult
     End Function
     ''' <summary>

@@ -62,16 +62,14 @@ Partial Public Class frmMain
 
 
     Private Sub btnPathMDF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPathMDF.Click
-        ' OpenFileDialog1 is shared by the MDF, LDF, restore and SQL pickers, and the dialog
-        ' result is not checked. On Cancel, the box receives whatever FileName the dialog held
-        ' last.
+        ' OpenFileDialog1 is shared by the MDF, LDF, restore and SQL pickers, so a box takes
+        ' FileName only on OK. On Cancel, it keeps its text.
         OpenFileDialog1.Filter = "MDF-files (*.mdf)|*.mdf"
         OpenFileDialog1.DefaultExt = "mdf"
         OpenFileDialog1.ShowReadOnly = True
         OpenFileDialog1.Title = "Open MDF-file"
         OpenFileDialog1.ReadOnlyChecked = True
-        OpenFileDialog1.ShowDialog()
-        txtPathMDF.Text = OpenFileDialog1.FileName.Trim
+        If OpenFileDialog1.ShowDialog() = DialogResult.OK Then txtPathMDF.Text = OpenFileDialog1.FileName.Trim
     End Sub
 
     Private Sub btnPathLDF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPathLDF.Click
@@ -80,8 +78,7 @@ Partial Public Class frmMain
         OpenFileDialog1.ShowReadOnly = True
         OpenFileDialog1.Title = "Open LDF-file"
         OpenFileDialog1.ReadOnlyChecked = True
-        OpenFileDialog1.ShowDialog()
-        txtPathLDF.Text = OpenFileDialog1.FileName.Trim
+        If OpenFileDialog1.ShowDialog() = DialogResult.OK Then txtPathLDF.Text = OpenFileDialog1.FileName.Trim
 
     End Sub
 
@@ -177,8 +174,7 @@ Partial Public Class frmMain
             ' With database X chosen, the dialog starts at X.dat.
             SaveFileDialog1.FileName = cmbBaseNameBackup.Text & ".dat"
         End If
-        SaveFileDialog1.ShowDialog()
-        txtPathBackup.Text = SaveFileDialog1.FileName.Trim
+        If SaveFileDialog1.ShowDialog() = DialogResult.OK Then txtPathBackup.Text = SaveFileDialog1.FileName.Trim
 
     End Sub
 
@@ -269,8 +265,7 @@ Partial Public Class frmMain
         OpenFileDialog1.ShowReadOnly = True
         OpenFileDialog1.Title = "Open Backup-file"
         OpenFileDialog1.ReadOnlyChecked = True
-        OpenFileDialog1.ShowDialog()
-        txtPathRestore.Text = OpenFileDialog1.FileName.Trim
+        If OpenFileDialog1.ShowDialog() = DialogResult.OK Then txtPathRestore.Text = OpenFileDialog1.FileName.Trim
     End Sub
 
     Private Sub btnBackup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBackup.Click
@@ -684,8 +679,7 @@ Partial Public Class frmMain
         OpenFileDialog1.ShowReadOnly = True
         OpenFileDialog1.Title = "Open SQL-file"
         OpenFileDialog1.ReadOnlyChecked = True
-        OpenFileDialog1.ShowDialog()
-        txtPathSQL.Text = OpenFileDialog1.FileName.Trim
+        If OpenFileDialog1.ShowDialog() = DialogResult.OK Then txtPathSQL.Text = OpenFileDialog1.FileName.Trim
     End Sub
 
     Private Sub btnLoadSQL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLoadSQL.Click

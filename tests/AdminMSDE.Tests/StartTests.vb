@@ -29,4 +29,10 @@ Public Class StartTests
         ' Here, not in the finalizer, where Mono fails to detach it from its owner.
         dialog.Dispose()
     End Sub
+
+    <Fact>
+    Public Sub UpdatePath_DropsOneTrailingBackslashAndKeepsAnEmptyPath()
+        Assert.Equal("C:\Data", UpdatePath(" C:\Data\ "))
+        Assert.Equal("", UpdatePath("   "))
+    End Sub
 End Class
