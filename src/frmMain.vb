@@ -116,7 +116,7 @@ Partial Public Class frmMain
 
         Catch ex As SqlClient.SqlException
             Me.Cursor = Cursors.Default
-            MsgErSQL(ex, 48)
+            MsgErSQL(ex, vbExclamation)
             Exit Sub
         End Try
         Me.Cursor = Cursors.Default
@@ -143,7 +143,7 @@ Partial Public Class frmMain
             cmd.CommandType = CommandType.Text
             dr = cmd.ExecuteReader
         Catch ex As Exception
-            MsgErSQL(ex, 48)
+            MsgErSQL(ex, vbExclamation)
             Exit Sub
         End Try
         ' DB_ID of an unknown name is NULL and matches no row, so a misspelled name also reports
@@ -214,7 +214,7 @@ Partial Public Class frmMain
             End While
 
         Catch ex As SqlClient.SqlException
-            MsgErSQL(ex, 48)
+            MsgErSQL(ex, vbExclamation)
         End Try
 
     End Sub
@@ -302,7 +302,7 @@ Partial Public Class frmMain
 
         Catch ex As SqlClient.SqlException
             Me.Cursor = Cursors.Default
-            MsgErSQL(ex, 48)
+            MsgErSQL(ex, vbExclamation)
             Exit Sub
         End Try
         Me.Cursor = Cursors.Default
@@ -327,7 +327,7 @@ Partial Public Class frmMain
             cmd.CommandType = CommandType.Text
             dr = cmd.ExecuteReader
         Catch ex As Exception
-            MsgErSQL(ex, 48)
+            MsgErSQL(ex, vbExclamation)
             Exit Sub
         End Try
         If dr.HasRows Then
@@ -374,7 +374,7 @@ Partial Public Class frmMain
             End While
 
         Catch ex As SqlClient.SqlException
-            MsgErSQL(ex, 48)
+            MsgErSQL(ex, vbExclamation)
         End Try
 
     End Sub
@@ -404,7 +404,7 @@ Partial Public Class frmMain
 
         Catch ex As SqlClient.SqlException
             Me.Cursor = Cursors.Default
-            MsgErSQL(ex, 48)
+            MsgErSQL(ex, vbExclamation)
             Exit Sub
         End Try
         Me.Cursor = Cursors.Default
@@ -513,7 +513,7 @@ Partial Public Class frmMain
 
         Catch ex As SqlClient.SqlException
             Me.Cursor = Cursors.Default
-            MsgErSQL(ex, 48)
+            MsgErSQL(ex, vbExclamation)
             Exit Sub
         End Try
         Me.Cursor = Cursors.Default
@@ -573,7 +573,7 @@ Partial Public Class frmMain
             End If
         Catch ex As SqlClient.SqlException
             Me.Cursor = Cursors.Default
-            MsgErSQL(ex, 48)
+            MsgErSQL(ex, vbExclamation)
             Exit Sub
         End Try
         Me.Cursor = Cursors.Default
@@ -636,7 +636,7 @@ Partial Public Class frmMain
             i = cmd.ExecuteNonQuery
         Catch ex As SqlClient.SqlException
             Me.Cursor = Cursors.Default
-            MsgErSQL(ex, 48)
+            MsgErSQL(ex, vbExclamation)
             Exit Sub
         End Try
         Me.Cursor = Cursors.Default
