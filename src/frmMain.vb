@@ -186,7 +186,7 @@ Partial Public Class frmMain
             cmd.CommandType = CommandType.Text
             cmd.Parameters.AddWithValue("@dbname", cmbBaseNameDetach.Text)
 
-            While 1 <> 0
+            While True
                 i = 0
                 ' nl is tested before it is incremented. At most 101 passes run (nl 0 through
                 ' 100), each killing one spid, before the warning appears.
@@ -351,7 +351,7 @@ Partial Public Class frmMain
             cmd.CommandType = CommandType.Text
             cmd.Parameters.AddWithValue("@dbname", cmbBaseNameRestore.Text)
 
-            While 1 <> 0
+            While True
                 i = 0
                 If nl > 100 Then
                     MessageBox.Show("Error!", "", MessageBoxButtons.OK, MessageBoxIcon.Warning)
