@@ -111,8 +111,7 @@ Partial Public Class frmMain
             cmd.Parameters.AddWithValue("@dbname", txtBaseName.Text.Trim)
             cmd.Parameters.AddWithValue("@filename1", txtPathMDF.Text.Trim)
             cmd.Parameters.AddWithValue("@filename2", txtPathLDF.Text.Trim)
-            Dim i As Integer
-            i = cmd.ExecuteNonQuery
+            cmd.ExecuteNonQuery()
 
         Catch ex As SqlClient.SqlException
             Me.Cursor = Cursors.Default
@@ -399,8 +398,7 @@ Partial Public Class frmMain
             ' button sits on this tab.
             cmd.CommandText = "EXEC sp_detach_db @dbname = @dbname, @skipchecks = 'True'"
             cmd.Parameters.AddWithValue("@dbname", cmbBaseNameDetach.Text)
-            Dim i As Integer
-            i = cmd.ExecuteNonQuery
+            cmd.ExecuteNonQuery()
 
         Catch ex As SqlClient.SqlException
             Me.Cursor = Cursors.Default
